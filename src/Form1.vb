@@ -42,7 +42,7 @@ Public Class Form1
                 sMsg = sMsg & " (." & sText & ")" & vbNewLine
             Next
         Else
-            TextBox1.AppendText("Error(s) occurred!" & vbNewLine)
+            sMsg = sMsg & "Error(s) occurred!" & vbNewLine
         End If
         Return sMsg
     End Function

@@ -22,4 +22,11 @@ Public Class Form1Tests
             Assert.EndsWith(" (.png)" & vbNewLine, sResult)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ReportsAFileThatCannotBeRead()
+        Using form As New Form1()
+            Assert.Equal("File: /no/such/file:" & vbNewLine & "Error(s) occurred!" & vbNewLine, form.FAnalizer("/no/such/file"))
+        End Using
+    End Sub
 End Class
