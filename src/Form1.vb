@@ -48,10 +48,10 @@ Public Class Form1
     End Function
 
     Private Sub TextBox1_DragDrop(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles TextBox1.DragDrop
-        If e.Data.GetDataPresent("FileNameW") Then
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim myFiles() As String
             ' Only the first of several dropped files is analysed.
-            myFiles = e.Data.GetData("FileNameW", True)
+            myFiles = e.Data.GetData(DataFormats.FileDrop, True)
             TextBox1.Text = FAnalizer(myFiles(0))
         End If
     End Sub

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports Xunit
 
 Public Class Form1Tests
@@ -12,6 +14,12 @@ Public Class Form1Tests
     Private Shared Function Png() As String
         Return TempFile(Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAIAAACQd1Pe"))
     End Function
+
+    ' Raises the box's DragDrop as Windows Forms does when something is dropped on it.
+    Private Shared Sub Drop(box As Control, data As DataObject)
+        Dim args As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, New Object() {args})
+    End Sub
 
     <Fact>
     Public Sub AnalysesAFile()
@@ -27,6 +35,18 @@ Public Class Form1Tests
     Public Sub ReportsAFileThatCannotBeRead()
         Using form As New Form1()
             Assert.Equal("File: /no/such/file:" & vbNewLine & "Error(s) occurred!" & vbNewLine, form.FAnalizer("/no/such/file"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DropAnalysesTheFirstFileOnlyAndIgnoresText()
+        Dim sFirst As String = Png()
+        Using form As New Form1()
+            Dim box As Control = form.Controls(0)
+            Drop(box, New DataObject(DataFormats.FileDrop, New String() {sFirst, TempFile(New Byte() {})}))
+            Assert.Equal(form.FAnalizer(sFirst), box.Text)
+            Drop(box, New DataObject(DataFormats.Text, "words"))
+            Assert.Equal(form.FAnalizer(sFirst), box.Text)
         End Using
     End Sub
 End Class
