@@ -16,7 +16,7 @@ static int results;
 /* Loads the definitions at sPath, or libmagic's own database when sPath is empty. */
 int TrID_LoadDefsPack(const char *sPath)
 {
-    magic_t m = magic_open(MAGIC_ERROR);
+    magic_t m = magic_open(MAGIC_NONE);
     if (m == NULL)
         return 0;
     if (magic_load(m, sPath[0] ? sPath : NULL) != 0) {
@@ -39,7 +39,7 @@ int TrID_SubmitFileA(const char *sFileName)
 static int describe(int flags, char *out)
 {
     const char *s;
-    magic_setflags(defs, MAGIC_ERROR | flags);
+    magic_setflags(defs, flags);
     s = magic_file(defs, submitted);
     if (s == NULL)
         return 0;
@@ -49,9 +49,11 @@ static int describe(int flags, char *out)
 
 int TrID_Analyze(void)
 {
+    FILE *f;
     results = 0;
-    if (defs == NULL || submitted[0] == '\0')
+    if (defs == NULL || submitted[0] == '\0' || (f = fopen(submitted, "rb")) == NULL)
         return 0;
+    fclose(f);
     if (!describe(MAGIC_NONE, filetype) || !describe(MAGIC_EXTENSION, fileext))
         return 0;
     results = 1;
