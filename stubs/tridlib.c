@@ -2,7 +2,6 @@
    TrIDLib declares. Built as libtridlib.so, which Mono finds for "tridlib.dll". Only the
    functions that the program calls; the identification itself is Debian's libmagic. */
 #include <stdio.h>
-#include <string.h>
 #include <magic.h>
 
 #define BUFLEN 4096
