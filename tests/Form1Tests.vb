@@ -43,10 +43,11 @@ Public Class Form1Tests
         Dim sFirst As String = Png()
         Using form As New Form1()
             Dim box As Control = form.Controls(0)
+            Dim sExpected As String = form.FAnalizer(sFirst)
             Drop(box, New DataObject(DataFormats.FileDrop, New String() {sFirst, TempFile(New Byte() {})}))
-            Assert.Equal(form.FAnalizer(sFirst), box.Text)
+            Assert.Equal(sExpected, box.Text)
             Drop(box, New DataObject(DataFormats.Text, "words"))
-            Assert.Equal(form.FAnalizer(sFirst), box.Text)
+            Assert.Equal(sExpected, box.Text)
         End Using
     End Sub
 End Class
