@@ -8,7 +8,7 @@ Public Class Form1
         On Error Resume Next
         ' Strips the executable name from the startup path so that relative paths resolve against
         ' the program's own folder.
-        Environment.CurrentDirectory = Environment.GetCommandLineArgs(0).Replace("FileEXtAnal.exe", "")
+        Environment.CurrentDirectory = Path.GetDirectoryName(Environment.GetCommandLineArgs(0))
         ' With no argument this index throws, and On Error Resume Next lets the form open with an
         ' empty box.
         FileName = Environment.GetCommandLineArgs(1)
@@ -24,15 +24,15 @@ Public Class Form1
         Dim i As Int32, j As Int32, ret As Int32
 
         ' The definitions file is expected next to the executable.
-        ret = TrID_LoadDefsPack(Environment.GetCommandLineArgs(0).Replace("FileEXtAnal.exe", "") & "\TrIDDefs.TRD")
+        ret = TrID_LoadDefsPack(Path.GetDirectoryName(Environment.GetCommandLineArgs(0)) & "\TrIDDefs.TRD")
         ret = TrID_LoadDefsPack("")
         Dim sFile As String = FilePach
         ' Only the part after the last backslash is shown, e.g. "C:\a\b.exe" gives "b.exe".
         sMsg = "File: " & sFile.Substring(sFile.LastIndexOf("\") + 1) & ":" & vbNewLine
-        ret = TrID_SubmitFileA(sFile)
         ret = TrID_Get.DEF_AUTHOREMAIL
-        ret = TrID_Analyze
-        If ret <> 0 Then
+        ret = TrID_SubmitFileA(sFile)
+        If ret <> 0 Then ret = TrID_Analyze
+        If ret <> 0 AndAlso Err.Number = 0 Then
             j = TrID_GetInfoNET(TrID_Get.RES_NUM, 0, sText)
             ' Results are numbered from 1; with zero matches only the header line is returned.
             For i = 1 To j

@@ -32,10 +32,18 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub ReportsAFileThatCannotBeRead()
+    Public Sub ReportsAnAnalysisThatFails()
         Using form As New Form1()
             Assert.Equal("File: /no/such/file:" & vbNewLine & "Error(s) occurred!" & vbNewLine, form.FAnalizer("/no/such/file"))
         End Using
+        ' A copy of the program in a folder without the native library.
+        Dim sExe As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "FileEXtAnal.exe")
+        Directory.CreateDirectory(Path.GetDirectoryName(sExe))
+        File.Copy(GetType(Form1).Assembly.Location, sExe)
+        Dim sFile As String = Png()
+        Dim copy As Object = Assembly.LoadFile(sExe).CreateInstance("FileEXtAnal.Form1")
+        Assert.Equal("File: " & sFile & ":" & vbNewLine & "Error(s) occurred!" & vbNewLine, copy.FAnalizer(sFile))
+        copy.Dispose()
     End Sub
 
     <Fact>
