@@ -17,7 +17,7 @@ Public Class Form1
         End If
     End Sub
 
-    Public Function FAnalizer(FilePach As String) As String
+    Public Function FAnalizer(sFile As String) As String
         On Error Resume Next
         Dim sText As String = ""
         Dim sMsg As String = ""
@@ -26,7 +26,6 @@ Public Class Form1
         ' The definitions file is expected next to the executable.
         ret = TrID_LoadDefsPack(Path.GetDirectoryName(Environment.GetCommandLineArgs(0)) & "\TrIDDefs.TRD")
         ret = TrID_LoadDefsPack("")
-        Dim sFile As String = FilePach
         ' Only the part after the last backslash is shown, e.g. "C:\a\b.exe" gives "b.exe".
         sMsg = "File: " & sFile.Substring(sFile.LastIndexOf("\") + 1) & ":" & vbNewLine
         ret = TrID_Get.DEF_AUTHOREMAIL
