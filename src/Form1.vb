@@ -71,16 +71,16 @@ Module TrIDLib
 
     'функция-обертка для TrID_GetInfo в .NET
     Public Function TrID_GetInfoNET(ByVal lInfoType As Int32, ByVal lInfoIdx As Int32, ByRef sRes As String) As Int32
-        Dim SysLib As Int32
+        Dim ret As Int32
         Dim k As Int32
         ' The native call writes a null-terminated string into this 4096-character buffer, so it
         ' must be presized before the call.
         sRes = Space$(4096)
-        SysLib = TrID_GetInfo(lInfoType, lInfoIdx, sRes)
+        ret = TrID_GetInfo(lInfoType, lInfoIdx, sRes)
         'Обрезка буфера sRes по первой нулевой литере (k - индекс первого вхождения литеры Chr(0))
         k = sRes.IndexOf(Chr(0))
         sRes = sRes.Substring(0, k)
-        Return SysLib
+        Return ret
     End Function
     ' перечисления для доступа к DLL
     Public Enum TrID_Get
