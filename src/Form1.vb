@@ -28,7 +28,6 @@ Public Class Form1
         ret = TrID_LoadDefsPack("")
         ' Only the part after the last backslash is shown, e.g. "C:\a\b.exe" gives "b.exe".
         sMsg = "File: " & sFile.Substring(sFile.LastIndexOf("\") + 1) & ":" & vbNewLine
-        ret = TrID_Get.DEF_AUTHOREMAIL
         ret = TrID_SubmitFileA(sFile)
         If ret <> 0 Then ret = TrID_Analyze
         If ret <> 0 AndAlso Err.Number = 0 Then
