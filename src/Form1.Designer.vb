@@ -1,5 +1,4 @@
 Imports System
-Imports System.Runtime.InteropServices 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form1
     Inherits System.Windows.Forms.Form
